@@ -578,9 +578,7 @@ Partial Class Form1
         '
         'EnableAutoSettingMenuItem
         '
-        Me.EnableAutoSettingMenuItem.Checked = True
         Me.EnableAutoSettingMenuItem.CheckOnClick = True
-        Me.EnableAutoSettingMenuItem.CheckState = System.Windows.Forms.CheckState.Checked
         Me.EnableAutoSettingMenuItem.Name = "EnableAutoSettingMenuItem"
         Me.EnableAutoSettingMenuItem.Size = New System.Drawing.Size(209, 22)
         Me.EnableAutoSettingMenuItem.Text = "Enable AutoAnalysis"
