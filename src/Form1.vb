@@ -344,8 +344,8 @@ Public Class Form1
 
         If Not tempBmp Is Nothing Then 'if the image is loaded...
             'move the alterings by 2 pixels for the pixel backgrounds if you hit the edge
-            If imageOverlay.cursorMarkerX = imageOverlay.boundryX + imageOverlay.boundryWidth Then backgroundCorrectX = -2
-            If imageOverlay.cursorMarkerY = imageOverlay.boundryY + imageOverlay.boundryHeight Then backgroundCorrectY = -2
+            If imageOverlay.cursorMarkerX >= imageOverlay.boundryX + imageOverlay.boundryWidth - 1 Then backgroundCorrectX = -2
+            If imageOverlay.cursorMarkerY >= imageOverlay.boundryY + imageOverlay.boundryHeight - 1 Then backgroundCorrectY = -2
             'pick a color for the tracking cursor
             If tempBmp.GetPixel(imageOverlay.cursorMarkerX + backgroundCorrectX, imageOverlay.cursorMarkerY + backgroundCorrectY).GetBrightness > 0.5 Then
                 curPen = New Pen(Color.Black)

@@ -104,10 +104,10 @@ Public Class displayOverlay
         If _image IsNot Nothing Then
 
             validateCursorLocation()
-            ' On the right or bottom edge, brightness is sampled two pixels back instead of
-            ' forward so GetPixel stays inside the bitmap.
-            If _cursorMarkerX = _boundryX + _boundryWidth Then negativeXOffset = -2
-            If _cursorMarkerY = _boundryY + _boundryHeight Then negativeYOffset = -2
+            ' On or next to the right or bottom edge, brightness is sampled two pixels back instead
+            ' of forward so GetPixel stays inside the bitmap.
+            If _cursorMarkerX >= _boundryX + _boundryWidth - 1 Then negativeXOffset = -2
+            If _cursorMarkerY >= _boundryY + _boundryHeight - 1 Then negativeYOffset = -2
 
             ' A bright background gives a black cursor and a dark one gives white, so the cursor
             ' stays visible.
