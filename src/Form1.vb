@@ -46,7 +46,7 @@ Public Class Form1
             .minNoteDuration = 0
             .maxNoteDuration = 4
             .song = Song
-            .leadVolume = 119
+            .leadVolume = leadVolume.Value
             .accompanyVolume = 90
             .imageOverlay = imageOverlay
         End With
@@ -240,6 +240,10 @@ Public Class Form1
 
     Private Sub leadVolume_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles leadVolume.ValueChanged
         processor.leadVolume = leadVolume.Value
+    End Sub
+
+    Private Sub accompanyVolume_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles accompanyVolume.ValueChanged
+        processor.accompanyVolume = accompanyVolume.Value
     End Sub
 
     Private Sub midC_BackColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles midC.BackColorChanged
@@ -704,11 +708,11 @@ Public Class Form1
         My.Settings.enableAutoAnalysis = EnableAutoSettingMenuItem.Checked
     End Sub
 
-    Private Sub AverageToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AverageToolStripMenuItem.Click
+    Private Sub AverageToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AverageToolStripMenuItem.Click, AverageToolStripMenuItem1.Click
         midC.BackColor = getAverageColor(tempBmp, imageOverlay)
     End Sub
 
-    Private Sub DominantToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DominantToolStripMenuItem.Click
+    Private Sub DominantToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DominantToolStripMenuItem.Click, DominantToolStripMenuItem1.Click
         If GetInputState() <> 0 Then Application.DoEvents()
         midC.BackColor = getDominantColor(tempBmp, imageOverlay)
     End Sub

@@ -37,7 +37,7 @@ Friend Module UI
         Dim watch As New Timer With {.Interval = 100}
         AddHandler watch.Tick, Sub()
                                    For Each dialog As Form In Application.OpenForms
-                                       If dialog.Modal Then
+                                       If dialog.Modal AndAlso dialog.Visible Then
                                            watch.Stop()
                                            answered.Add(dialog.Text)
                                            If text IsNot Nothing Then dialog.ActiveControl.Text = text

@@ -1,0 +1,46 @@
+''' <summary>Jobs 7 and 13: Middle C and the voice settings reach the processor and the song.</summary>
+Public Class VoiceTests
+    <Fact>
+    Public Sub VolumesReachTheNotesAndStayMidiVelocities()
+        image2midi.My.MyProject.Forms.Form1 = Nothing
+        Dim form As image2midi.Form1 = UI.mainForm()
+        UI.loadPicture(UI.makePicture("saturated.png", 40, 30, Function(x, y) Color.FromArgb(255, x * 6, 0)))
+        form.EnableChordsMenuItem.Checked = True
+        form.EnableVersesMenuItem.Checked = False
+        form.minNoteCombo.SelectedIndex = 0
+        form.maxNoteCombo.SelectedIndex = 0
+        form.resolutionUpDown.Value = 90
+
+        Dim song As midiFile = UI.saveMidi("loud.mid")
+        Assert.Equal(127, song.notes(0).Concat(song.notes(1)).Max(Function(n) n.data2))
+
+        form.leadVolume.Value = 60
+        form.accompanyVolume.Value = 50
+        song = UI.saveMidi("quiet.mid")
+        Assert.All(song.notes(0).Concat(song.notes(1)), Sub(n) Assert.InRange(n.data2, 55, 70))
+        Assert.NotEmpty(song.notes(2))
+        Assert.All(song.notes(2).Concat(song.notes(3)).Concat(song.notes(4)), Sub(n) Assert.InRange(n.data2, 40, 55))
+    End Sub
+
+    <Fact>
+    Public Sub MiddleCTakesTheColourOfMenuAndShiftClick()
+        Dim form As image2midi.Form1 = UI.mainForm()
+        UI.loadPicture(UI.gradientPicture())
+        Dim picture As Bitmap = UI.field(form, "tempBmp")
+        form.midC.BackColor = Color.White
+
+        form.AverageToolStripMenuItem1.PerformClick()
+        Assert.Equal(image2midi.supportRoutines.getAverageColor(picture, UI.overlay), form.midC.BackColor)
+        Assert.Equal(CInt(form.midC.BackColor.GetHue / 360 * 12) - 1, UI.processor.noteAdjustment)
+        Assert.Equal(4 - CInt(form.midC.BackColor.GetBrightness * 8), UI.processor.octaveAdjustment)
+
+        form.DominantToolStripMenuItem1.PerformClick()
+        Assert.Equal(image2midi.supportRoutines.getDominantColor(picture, UI.overlay), form.midC.BackColor)
+
+        Cursor.Position = form.PictureBox2.PointToScreen(New Point(50, 5))
+        UI.holdingKey("Shift_L", Sub() UI.invoke(form, "picturebox2_Click", Nothing, EventArgs.Empty))
+        Dim pixel As Color = picture.GetPixel(50, 5)
+        Assert.Equal(image2midi.supportRoutines.FromHSB(image2midi.supportRoutines.regionAverageHue(picture, 50, 5), pixel.GetSaturation, pixel.GetBrightness), form.midC.BackColor)
+        Assert.Equal({0, 0}, {UI.overlay.cursorMarkerX, UI.overlay.cursorMarkerY})
+    End Sub
+End Class
