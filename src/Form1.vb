@@ -461,11 +461,13 @@ Public Class Form1
     End Sub
 
     Private Sub IndexToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles IndexToolStripMenuItem.Click
-        Help.ShowHelpIndex(Me, HelpProvider1.HelpNamespace)
+        'Mono's Help does nothing for a HelpNavigator: open the file, whose viewer has an index
+        Help.ShowHelp(Me, HelpProvider1.HelpNamespace)
     End Sub
 
     Private Sub SearchToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SearchToolStripMenuItem.Click
-        Help.ShowHelp(Me, HelpProvider1.HelpNamespace, HelpNavigator.Find, "")
+        'Mono's Help does nothing for a HelpNavigator: open the file, whose viewer has a search
+        Help.ShowHelp(Me, HelpProvider1.HelpNamespace)
     End Sub
 
     Private Sub autoButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles autoButton.Click
