@@ -1,6 +1,7 @@
 Imports System.IO
 
 ''' <summary>Job 15: Help → Contents, Index and Search open the help file in the viewer.</summary>
+<Collection("main form")>
 Public Class HelpTests
     <Fact>
     Public Sub HelpMenuOpensTheBuiltHelpFileInTheViewer()

@@ -1,5 +1,4 @@
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
+<Collection("main form")>
 Public Class StartTests
     <Fact>
     Public Sub MainFormShowsTheSavedInstrumentAndAutoAnalysisFlag()

@@ -2,6 +2,23 @@ Imports System.IO
 Imports System.Reflection
 
 ''' <summary>
+''' Every test class shares the main form, so all run as one collection, one after another. At its end
+''' the form is disposed: Mono cannot dispose its status strip from the finalizer when the tests end.
+''' </summary>
+<CollectionDefinition("main form")>
+Public Class mainFormCollection
+    Implements ICollectionFixture(Of mainFormDisposal)
+End Class
+
+Public Class mainFormDisposal
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        image2midi.My.MyProject.Forms.Form1 = Nothing
+    End Sub
+End Class
+
+''' <summary>
 ''' Reaches the main form as the program makes it (My.Forms), its private parts, and its dialogs.
 ''' </summary>
 Friend Module UI
@@ -29,22 +46,24 @@ Friend Module UI
     End Function
 
     ''' <summary>
-    ''' Answers the next modal dialog as a person would: types text into its focused box when text is
-    ''' given, then presses its accept button (Open, Save or OK). Returns the answered dialogs' titles.
+    ''' Answers the next modal dialogs as a person would, one answer each in turn: types the answer into
+    ''' the dialog's focused box (Nothing types nothing), then presses its accept button (Open, Save or
+    ''' OK). Returns the answered dialogs' titles.
     ''' </summary>
-    Function answerDialog(Optional ByVal text As String = Nothing) As List(Of String)
+    Function answerDialogs(ParamArray answers() As String) As List(Of String)
         Dim answered As New List(Of String)
+        Dim lastAnswered As Form = Nothing
         Dim watch As New Timer With {.Interval = 100}
         AddHandler watch.Tick, Sub()
-                                   For Each dialog As Form In Application.OpenForms
-                                       If dialog.Modal AndAlso dialog.Visible Then
-                                           watch.Stop()
-                                           answered.Add(dialog.Text)
-                                           If text IsNot Nothing Then dialog.ActiveControl.Text = text
-                                           CType(dialog.AcceptButton, Button).PerformClick()
-                                           Exit For
-                                       End If
-                                   Next
+                                   Dim dialog As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
+                                   If dialog IsNot lastAnswered Then
+                                       lastAnswered = dialog
+                                       If dialog Is Nothing Then Return
+                                       If answers(answered.Count) IsNot Nothing Then dialog.ActiveControl.Text = answers(answered.Count)
+                                       answered.Add(dialog.Text)
+                                       If answered.Count = answers.Length Then watch.Stop()
+                                       CType(dialog.AcceptButton, Button).PerformClick()
+                                   End If
                                End Sub
         watch.Start()
         Return answered
@@ -54,11 +73,11 @@ Friend Module UI
     Sub holdingKey(ByVal key As String, ByVal action As Action)
         Process.Start("xdotool", "keydown " & key).WaitForExit()
         Try
-            pumpUntil(Function() False, 0.2)
+            pumpUntil(Function() Control.ModifierKeys <> Keys.None, 2)
             action()
         Finally
             Process.Start("xdotool", "keyup " & key).WaitForExit()
-            pumpUntil(Function() False, 0.2)
+            pumpUntil(Function() Control.ModifierKeys = Keys.None, 2)
         End Try
     End Sub
 
@@ -112,15 +131,22 @@ Friend Module UI
 
     ''' <summary>File → Load → Image, answering the dialog with fileName.</summary>
     Sub loadPicture(ByVal fileName As String)
-        answerDialog(fileName)
+        answerDialogs(fileName)
         invoke(mainForm(), "loadImageMenuItem_Click", Nothing, EventArgs.Empty)
+    End Sub
+
+    ''' <summary>File → Save → Configuration, answering the dialog with a new fileName.</summary>
+    Sub saveConfiguration(ByVal fileName As String)
+        File.Delete(fileName)
+        answerDialogs(fileName)
+        invoke(mainForm(), "saveConfigurationMenuItem_Click", Nothing, EventArgs.Empty)
     End Sub
 
     ''' <summary>File → Save → Midi File, answering the dialog; returns the file read back.</summary>
     Function saveMidi(ByVal name As String) As midiFile
         Dim fileName As String = testFile(name)
         File.Delete(fileName)
-        answerDialog(fileName)
+        answerDialogs(fileName)
         invoke(mainForm(), "saveMidiMenuItem_Click", Nothing, EventArgs.Empty)
         Return New midiFile(fileName)
     End Function

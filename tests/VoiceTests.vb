@@ -1,4 +1,5 @@
 ''' <summary>Jobs 7 and 13: Middle C and the voice settings reach the processor and the song.</summary>
+<Collection("main form")>
 Public Class VoiceTests
     <Fact>
     Public Sub VolumesReachTheNotesAndStayMidiVelocities()
