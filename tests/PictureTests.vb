@@ -40,13 +40,11 @@ Public Class PictureTests
         Dim form As image2midi.Form1 = UI.mainForm()
         UI.loadPicture(UI.gradientPicture())
 
-        Cursor.Position = form.PictureBox2.PointToScreen(New Point(20, 15))
-        UI.invoke(form, "picturebox2_Click", Nothing, EventArgs.Empty)
+        UI.clickPicture(20, 15)
         Assert.Equal({"20", "15"}, {form.startXtext.Text, form.startYText.Text})
         Assert.Equal({20, 15}, {UI.processor.startX, UI.processor.startY})
 
-        Cursor.Position = form.PictureBox2.PointToScreen(New Point(75, 50))
-        UI.invoke(form, "picturebox2_Click", Nothing, EventArgs.Empty)
+        UI.clickPicture(75, 50)
         Assert.Equal({"58", "38"}, {form.startXtext.Text, form.startYText.Text})
 
         form.startXtext.Text = "x1y2"
@@ -61,8 +59,7 @@ Public Class PictureTests
     Public Sub AltDragSetsTheRegionAndKeepsTheStartPointInside()
         Dim form As image2midi.Form1 = UI.mainForm()
         UI.loadPicture(UI.gradientPicture())
-        Cursor.Position = form.PictureBox2.PointToScreen(New Point(2, 2))
-        UI.invoke(form, "picturebox2_Click", Nothing, EventArgs.Empty)
+        UI.clickPicture(2, 2)
 
         UI.holdingKey("Alt_L", Sub()
                                    UI.invoke(form, "picturebox2_MouseDown", Nothing, New MouseEventArgs(MouseButtons.Left, 1, 10, 5, 0))

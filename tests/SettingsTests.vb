@@ -43,8 +43,7 @@ Public Class SettingsTests
         Dim picture As String = UI.gradientPicture()
         Dim configuration As String = UI.testFile("saved.ism")
         UI.loadPicture(picture)
-        Cursor.Position = form.PictureBox2.PointToScreen(New Point(12, 10))
-        UI.invoke(form, "picturebox2_Click", Nothing, EventArgs.Empty)
+        UI.clickPicture(12, 10)
         UI.overlay.boundryX = 5 : UI.overlay.boundryY = 4 : UI.overlay.boundryWidth = 40 : UI.overlay.boundryHeight = 30
         form.smoothingUpDown.Value = 50 : form.resolutionUpDown.Value = 85 : form.leadCombo.Text = "Flute"
         form.minNoteCombo.SelectedIndex = 1 : form.maxNoteCombo.SelectedIndex = 3

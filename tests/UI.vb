@@ -69,6 +69,12 @@ Friend Module UI
         Return answered
     End Function
 
+    ''' <summary>Clicks the picture at x, y (the pointer is put there, as Form1 reads it).</summary>
+    Sub clickPicture(ByVal x As Integer, ByVal y As Integer)
+        Cursor.Position = mainForm().PictureBox2.PointToScreen(New Point(x, y))
+        invoke(mainForm(), "picturebox2_Click", Nothing, EventArgs.Empty)
+    End Sub
+
     ''' <summary>Runs action with a key (xdotool's name, such as Alt_L) held down on the display.</summary>
     Sub holdingKey(ByVal key As String, ByVal action As Action)
         Process.Start("xdotool", "keydown " & key).WaitForExit()

@@ -38,8 +38,7 @@ Public Class VoiceTests
         form.DominantToolStripMenuItem1.PerformClick()
         Assert.Equal(image2midi.supportRoutines.getDominantColor(picture, UI.overlay), form.midC.BackColor)
 
-        Cursor.Position = form.PictureBox2.PointToScreen(New Point(50, 5))
-        UI.holdingKey("Shift_L", Sub() UI.invoke(form, "picturebox2_Click", Nothing, EventArgs.Empty))
+        UI.holdingKey("Shift_L", Sub() UI.clickPicture(50, 5))
         Dim pixel As Color = picture.GetPixel(50, 5)
         Assert.Equal(image2midi.supportRoutines.FromHSB(image2midi.supportRoutines.regionAverageHue(picture, 50, 5), pixel.GetSaturation, pixel.GetBrightness), form.midC.BackColor)
         Assert.Equal({0, 0}, {UI.overlay.cursorMarkerX, UI.overlay.cursorMarkerY})
