@@ -77,6 +77,8 @@ Friend Module UI
 
     ''' <summary>Runs action with a key (xdotool's name, such as Alt_L) held down on the display.</summary>
     Sub holdingKey(ByVal key As String, ByVal action As Action)
+        'With no window manager, keys go to the window under the pointer
+        Cursor.Position = mainForm().PictureBox2.PointToScreen(Point.Empty)
         Process.Start("xdotool", "keydown " & key).WaitForExit()
         Try
             pumpUntil(Function() Control.ModifierKeys <> Keys.None, 2)
