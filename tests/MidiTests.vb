@@ -39,9 +39,10 @@ Public Class MidiTests
 
         Assert.Equal({1, 6, 128}, {song.format, song.tracks.Count, song.division})
         For track As Integer = 0 To 4
+            Dim channel As Integer = track
             Dim programChange As midiFile.midiEvent = song.events(track, &HC0).Single
-            Assert.Equal({&HC0 + track, 71}, {programChange.status, programChange.data1})
-            Assert.All(song.tracks(track).Where(Function(e) e.status < &HF0), Sub(e) Assert.Equal(track, e.status And &HF))
+            Assert.Equal({&HC0 + channel, 71}, {programChange.status, programChange.data1})
+            Assert.All(song.tracks(track).Where(Function(e) e.status < &HF0), Sub(e) Assert.Equal(channel, e.status And &HF))
         Next
         Assert.NotEmpty(song.notes(0))
         Assert.NotEmpty(song.notes(2))
