@@ -381,6 +381,8 @@ Partial Class Form1
         'midC
         '
         Me.midC.ContextMenuStrip = Me.midCMenuStrip
+        'Mono gives a text box its own menu, which a right-click shows before the ContextMenuStrip
+        Me.midC.ContextMenu = Nothing
         Me.midC.Location = New System.Drawing.Point(6, 127)
         Me.midC.Name = "midC"
         Me.midC.Size = New System.Drawing.Size(42, 20)

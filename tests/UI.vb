@@ -75,6 +75,12 @@ Friend Module UI
         invoke(mainForm(), "picturebox2_Click", Nothing, EventArgs.Empty)
     End Sub
 
+    ''' <summary>Clicks a point of a control on the display with a mouse button (xdotool's: 1 left, 3 right).</summary>
+    Sub clickOnDisplay(ByVal onControl As Control, ByVal at As Point, ByVal button As Integer)
+        Cursor.Position = onControl.PointToScreen(at)
+        Process.Start("xdotool", "click " & button).WaitForExit()
+    End Sub
+
     ''' <summary>Runs action with a key (xdotool's name, such as Alt_L) held down on the display.</summary>
     Sub holdingKey(ByVal key As String, ByVal action As Action)
         'With no window manager, keys go to the window under the pointer

@@ -38,6 +38,21 @@ Public Class VoiceTests
         form.DominantToolStripMenuItem1.PerformClick()
         Assert.Equal(image2midi.supportRoutines.getDominantColor(picture, UI.overlay), form.midC.BackColor)
 
+        'A right-click on the Mid C box opens Average / Dominant. Should Mono's own text box menu open
+        'instead, it holds the events until it closes: a click beside it closes it
+        Dim closer As New Timer With {.Interval = 2000}
+        AddHandler closer.Tick, Sub() UI.clickOnDisplay(form.midC, New Point(2, 2), 1)
+        form.midC.BackColor = Color.White
+        closer.Start()
+        UI.clickOnDisplay(form.midC, New Point(10, 10), 3)
+        UI.pumpUntil(Function() form.midCMenuStrip.Visible, 3)
+        closer.Dispose()
+        Assert.True(form.midCMenuStrip.Visible, "the right-click did not open Average / Dominant")
+        Dim dominant As Rectangle = form.DominantToolStripMenuItem.Bounds
+        UI.clickOnDisplay(form.midCMenuStrip, New Point(dominant.X + dominant.Width \ 2, dominant.Y + dominant.Height \ 2), 1)
+        UI.pumpUntil(Function() form.midC.BackColor <> Color.White, 3)
+        Assert.Equal(image2midi.supportRoutines.getDominantColor(picture, UI.overlay), form.midC.BackColor)
+
         UI.holdingKey("Shift_L", Sub() UI.clickPicture(50, 5))
         Dim pixel As Color = picture.GetPixel(50, 5)
         Assert.Equal(image2midi.supportRoutines.FromHSB(image2midi.supportRoutines.regionAverageHue(picture, 50, 5), pixel.GetSaturation, pixel.GetBrightness), form.midC.BackColor)
