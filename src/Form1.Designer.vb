@@ -307,7 +307,6 @@ Partial Class Form1
         Me.scaleLow.Size = New System.Drawing.Size(54, 20)
         Me.scaleLow.TabIndex = 39
         Me.scaleLow.Tag = ""
-        Me.scaleLow.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         Me.scaleLow.Value = New Decimal(New Integer() {20, 0, 0, 0})
         '
         'Label13
