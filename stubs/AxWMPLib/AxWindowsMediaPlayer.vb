@@ -1,6 +1,6 @@
 ' Stand-in for the Windows Media Player ActiveX control (AxWMPLib / WMPLib), a device that is not
-' to be had here. It keeps the members the program calls. It plays no sound: setting URL loads the
-' file and starts "playing", and a moment later, on the UI thread, the media ends.
+' to be had here. It keeps the members the program calls. It plays no sound: setting URL starts
+' "playing" the file, and a moment later, on the UI thread, the media ends.
 Imports System.ComponentModel
 Imports System.Windows.Forms
 
@@ -30,7 +30,6 @@ Namespace AxWMPLib
 
         Private WithEvents playTimer As New Timer With {.Interval = 500}
         Private _url As String = ""
-        Private _media As Byte()
         Private _playState As WMPLib.WMPPlayState = WMPLib.WMPPlayState.wmppsUndefined
 
         Public Property OcxState As AxHost.State
@@ -46,7 +45,6 @@ Namespace AxWMPLib
                 Return _url
             End Get
             Set(ByVal value As String)
-                _media = System.IO.File.ReadAllBytes(value)
                 _url = value
                 changeState(WMPLib.WMPPlayState.wmppsPlaying)
                 playTimer.Start()
@@ -56,7 +54,6 @@ Namespace AxWMPLib
         ''' <summary>Unloads the media without raising PlayStateChange.</summary>
         Public Sub close()
             playTimer.Stop()
-            _media = Nothing
             _url = ""
             _playState = WMPLib.WMPPlayState.wmppsUndefined
         End Sub
