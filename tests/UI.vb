@@ -23,6 +23,8 @@ End Class
 ''' </summary>
 Friend Module UI
     Function mainForm() As image2midi.Form1
+        'xunit sets its own context for each test; what the form starts in the background (a picture loading) must end on the form's thread
+        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext)
         Dim form As image2midi.Form1 = image2midi.My.MyProject.Forms.Form1
         If Not form.Visible Then form.Show()
         Application.DoEvents()
