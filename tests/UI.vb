@@ -73,8 +73,9 @@ Friend Module UI
 
     ''' <summary>Clicks the picture at x, y (the pointer is put there, as Form1 reads it).</summary>
     Sub clickPicture(ByVal x As Integer, ByVal y As Integer)
-        Cursor.Position = mainForm().PictureBox2.PointToScreen(New Point(x, y))
-        invoke(mainForm(), "picturebox2_Click", Nothing, EventArgs.Empty)
+        Dim form As image2midi.Form1 = mainForm()
+        Cursor.Position = form.PictureBox2.PointToScreen(New Point(x, y))
+        invoke(form, "picturebox2_Click", Nothing, EventArgs.Empty)
     End Sub
 
     ''' <summary>Clicks a point of a control on the display with a mouse button (xdotool's: 1 left, 3 right).</summary>
