@@ -381,11 +381,11 @@ Public Class Form1
     Private Function LoadImageSettings(ByVal Filename As String) As Boolean
         Try
             'Load the saved information
-            Dim Reader As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
-            Dim InputFile As New FileStream(Filename, FileMode.Open, FileAccess.Read, FileShare.Read)
-            Dim programInfo As processInfo = Reader.Deserialize(InputFile)
-
-            InputFile.Close()
+            Dim Reader As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter With {.Binder = New processInfoBinder}
+            Dim programInfo As processInfo
+            Using InputFile As New FileStream(Filename, FileMode.Open, FileAccess.Read, FileShare.Read)
+                programInfo = Reader.Deserialize(InputFile)
+            End Using
             'Load the saved settings into our objects
             With programInfo
                 Me.smoothingUpDown.Value = .smoothing

@@ -1,6 +1,7 @@
 ''' <summary>
 ''' Binary serialization writes private field names, so renaming a field such as _imagePath or
-''' _scalehigh breaks reading earlier data. Any new field must also be a serializable type.
+''' _scalehigh breaks reading earlier data. Any new field must also be a serializable type, and one
+''' that processInfoBinder lets through.
 ''' </summary>
 <Serializable()> _
 Public Class processInfo
@@ -282,4 +283,19 @@ Public Class processInfo
         _scalehigh = scaleHigh
         _darkNoteLong = darkNoteLong
     End Sub
+End Class
+
+''' <summary>
+''' Lets a settings file bring back only what a processInfo holds: itself and its Color. Any other
+''' type in the file is refused with a SerializationException before it is made.
+''' </summary>
+Public Class processInfoBinder
+    Inherits System.Runtime.Serialization.SerializationBinder
+
+    Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+        For Each allowed As Type In {GetType(processInfo), GetType(Color)}
+            If typeName = allowed.FullName Then Return allowed
+        Next
+        Throw New System.Runtime.Serialization.SerializationException("Not a settings file type: " & typeName)
+    End Function
 End Class

@@ -82,6 +82,17 @@ Public Class SettingsTests
         Assert.Equal(2, answered.Count)
         Assert.Equal(33, form.smoothingUpDown.Value)
 
+        'A file holding anything but a configuration is refused before what it holds is made
+        Dim otherObject As String = UI.testFile("other.ism")
+        Using output As New FileStream(otherObject, FileMode.Create)
+            Call New Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(output, New notSettings)
+        End Using
+        answered = UI.answerDialogs(otherObject, Nothing)
+        UI.invoke(form, "loadConfigurationMenuItem_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(2, answered.Count)
+        Assert.Equal(0, notSettings.made)
+        Assert.Equal(33, form.smoothingUpDown.Value)
+
         Dim moved As String = UI.makePicture("moved.png", 30, 20, Function(x, y) Color.Blue)
         Dim picture As String = UI.makePicture("tomove.png", 30, 20, Function(x, y) Color.Blue)
         Dim configuration As String = UI.testFile("moved.ism")
@@ -166,5 +177,16 @@ Public Class SettingsTests
         Finally
             about.Close()
         End Try
+    End Sub
+End Class
+
+''' <summary>Something other than a configuration, which counts each time it is read back from a file.</summary>
+<Serializable>
+Public Class notSettings
+    Public Shared made As Integer
+
+    <Runtime.Serialization.OnDeserialized>
+    Private Sub counted(ByVal context As Runtime.Serialization.StreamingContext)
+        made += 1
     End Sub
 End Class
