@@ -90,13 +90,15 @@ Public Class Form1
 
             processor.analyzeImageData(tempBmp, EnableSustainMenuItem.Checked, DarkPixelsLongNotesMenuItem.Checked)
             PictureBox2.Load()
+
+            'Save to a temp file, then play it in the interface
+            Song.Save(My.Application.Info.DirectoryPath & "\temp.mid")
         Catch ex As Exception
-            MsgBox("Error while saving: " & ex.Message.ToString)
+            MsgBox("Error while playing: " & ex.Message.ToString)
+            playMidi.Enabled = True
+            Me.Cursor = Cursors.Default
             Exit Sub
         End Try
-
-        'Save to a temp file, then play it in the interface
-        Song.Save(My.Application.Info.DirectoryPath & "\temp.mid")
         midiPlayer.Visible = True
         midiPlayer.URL = My.Application.Info.DirectoryPath & "\temp.mid"
         playMidi.Enabled = False

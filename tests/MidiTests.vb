@@ -29,6 +29,19 @@ Public Class MidiTests
         UI.pumpUntil(Function() form.playMidi.Enabled)
         Assert.True(form.playMidi.Enabled)
         Assert.False(form.midiPlayer.Visible)
+
+        'Where temp.mid cannot be written, Play says so and can be pressed again
+        File.Delete(tempFile)
+        Directory.CreateDirectory(tempFile)
+        Try
+            Dim answered As List(Of String) = UI.answerDialogs(New String() {Nothing})
+            form.playMidi.PerformClick()
+            Assert.Equal(1, answered.Count)
+            Assert.True(form.playMidi.Enabled)
+            Assert.Equal(Cursors.Default, form.Cursor)
+        Finally
+            Directory.Delete(tempFile)
+        End Try
     End Sub
 
     <Fact>
