@@ -1123,8 +1123,9 @@ Public Class imageProcessor
     End Function
 
     ''' <summary>
-    ''' Raises adjustableNote by one semitone per pass while the reduced ratio of base to adjustable
-    ''' frequency rounds above 1.5. A ratio already in the listed set returns the note unchanged.
+    ''' Raises adjustableNote by one semitone per pass while the ratio of base to adjustable frequency
+    ''' rounds above 1.5 and is not in the listed set. A ratio in the set, or at or below 1.5, returns
+    ''' the note as it stands.
     ''' </summary>
     Private Function harmonize(ByVal baseNote As Integer, ByVal adjustableNote As Integer) As Integer
         'here we find all values with a ratio of... 6:5 (1.2), 5:4 (1.25), 4:3 (1.3333), 3:2 (1.5), 8:5 (1.6), 2:1 (2)
@@ -1134,7 +1135,7 @@ Public Class imageProcessor
         Dim baseFrequency As Integer
         Dim adjustableFrequency As Integer
         Dim denominator As Integer
-        Dim numerator As Double = 2
+        Dim numerator As Double = 0
 
         ' Frequencies are held as Integer, so they are rounded to whole hertz (261.63 becomes
         ' 262). This runs before the 0 to 1 substitution, so a base note of 0 uses note 0's
@@ -1161,14 +1162,15 @@ Public Class imageProcessor
                 adjustableFrequency = NoteToFrequency(adjustableNote)
 
                 denominator = greatestCommonFactor(baseFrequency, adjustableFrequency)
-                baseFrequency /= denominator
-                adjustableFrequency /= denominator
 
                 ' Rounded to one decimal. Base 72 (523 Hz) and adjustable 60 (262 Hz) reduce by a
-                ' factor of 1 and give 2.0, so the loop stops at once.
-                numerator = Math.Round(baseFrequency / adjustableFrequency, 1)
+                ' factor of 1 and give 2.0, so the loop stops at once. The base stays whole for the
+                ' next pass.
+                numerator = Math.Round((baseFrequency / denominator) / (adjustableFrequency / denominator), 1)
 
-                If numerator > 1.5 Then adjustableNote += 1
+                ' Raising the note only lowers the ratio, so below 1.5 there is nothing to reach
+                If numerator < 1.5 Then Exit Do
+                If numerator > 1.5 And numerator <> 1.6 And numerator <> 2 Then adjustableNote += 1
 
             Loop
 

@@ -105,6 +105,14 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub HarmonizeRaisesANoteFarBelowToAnOctaveOrASixthBelow()
+        Dim processor As imageProcessor = newProcessor()
+        Dim harmonized = Function(baseNote As Integer, note As Integer) UI.invoke(processor, "harmonize", baseNote, note)
+        Assert.Equal({60, 48, 64}, {harmonized(72, 48), harmonized(60, 43), harmonized(72, 63)})
+        Assert.Equal({65, 60, 80}, {harmonized(72, 65), harmonized(60, 60), harmonized(72, 80)})
+    End Sub
+
+    <Fact>
     Public Sub TheSpiralVisitsPixelsOfTheRegionOnceUntilItPassesAllFourEdges()
         UI.mainForm().EnableVersesMenuItem.Checked = False
         Dim song As New midi
