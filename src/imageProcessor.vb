@@ -565,7 +565,7 @@ Public Class imageProcessor
         Catch ex As Exception
             ' Any exception ends the loop, but notes already sorted into the buffers are still
             ' written below.
-            MsgBox("1")
+            MsgBox("Error sorting notes - " & ex.Message)
         End Try
 
         'Reset Progress bar
@@ -670,7 +670,7 @@ Public Class imageProcessor
 
         'Add the second chorus at INDEX 0
         insertChorus(noteCollection, chorus(0), index(0))
-        addBridge(noteCollection, chorus(0).noteCount, chorus(0).noteCount + 1)
+        addBridge(noteCollection, chorus(0).noteCount - 1, chorus(0).noteCount)
 
         'Save the last count
         counter = noteCollection.Count
@@ -822,10 +822,10 @@ Public Class imageProcessor
                             .timeOffset = noteCollection(endNoteIndex).duration
                             .volume = noteCollection(endNoteIndex).volume
                         End With
-                        noteCollection.Insert(endNoteIndex, newNotes(1))
+                        noteCollection.Insert(endNoteIndex + 1, newNotes(1))
 
                         'Ripple
-                        rippleTimeOffset(noteCollection, endNoteIndex, newNotes(1).duration)
+                        rippleTimeOffset(noteCollection, endNoteIndex + 1, newNotes(1).duration)
 
                         'GARBAGE COLLECTION!
                         newNotes(0) = Nothing
