@@ -108,7 +108,7 @@ Module supportRoutines
         Next
 
         ' Ties keep the lowest hue, because only a strictly greater count moves maxAt.
-        For colPointer = 0 To 359
+        For colPointer = 0 To 360
             If (hsbArray(colPointer, 0) > hsbArray(maxAt, 0)) Then
                 maxAt = colPointer
             End If
@@ -166,6 +166,7 @@ Module supportRoutines
         Dim colPointer As Integer = 0
         Dim totalPixels As Long
         Dim averageHue As Single = 0
+        Dim hueSum As Numerics.Complex = 0
         Dim averageSaturation As Single = 0
         Dim averageBrightness As Single = 0
 
@@ -176,7 +177,7 @@ Module supportRoutines
         For rowPointer = imageOverlay.boundryY To imageOverlay.boundryY + imageOverlay.boundryHeight - 1
             If GetInputState() <> 0 Then Application.DoEvents()
             For colPointer = imageOverlay.boundryX To imageOverlay.boundryX + imageOverlay.boundryWidth - 1
-                averageHue = averageHue + image.GetPixel(colPointer, rowPointer).GetHue()
+                hueSum = hueSum + huePoint(image.GetPixel(colPointer, rowPointer).GetHue())
                 averageSaturation = averageSaturation + image.GetPixel(colPointer, rowPointer).GetSaturation()
                 averageBrightness = averageBrightness + image.GetPixel(colPointer, rowPointer).GetBrightness()
             Next
@@ -184,7 +185,7 @@ Module supportRoutines
         Next
 
         totalPixels = imageOverlay.boundryWidth * imageOverlay.boundryHeight
-        averageHue = averageHue / totalPixels
+        averageHue = hueOfSum(hueSum)
         averageSaturation = averageSaturation / totalPixels
         averageBrightness = averageBrightness / totalPixels
 
@@ -244,19 +245,31 @@ Module supportRoutines
     Public Function regionAverageHue(ByVal image As Bitmap, ByVal X As Integer, ByVal Y As Integer) As Single
         ' Reads the 3x3 block around the pixel, so X and Y must be at least one pixel from every
         ' edge.
-        Dim hueSum As Single
+        Dim hueSum As Numerics.Complex
 
-        hueSum = hueSum + image.GetPixel(X - 1, Y - 1).GetHue()
-        hueSum = hueSum + image.GetPixel(X, Y - 1).GetHue()
-        hueSum = hueSum + image.GetPixel(X + 1, Y - 1).GetHue()
-        hueSum = hueSum + image.GetPixel(X - 1, Y).GetHue()
-        hueSum = hueSum + image.GetPixel(X, Y).GetHue()
-        hueSum = hueSum + image.GetPixel(X + 1, Y).GetHue()
-        hueSum = hueSum + image.GetPixel(X - 1, Y + 1).GetHue()
-        hueSum = hueSum + image.GetPixel(X, Y + 1).GetHue()
-        hueSum = hueSum + image.GetPixel(X + 1, Y + 1).GetHue()
+        hueSum = hueSum + huePoint(image.GetPixel(X - 1, Y - 1).GetHue())
+        hueSum = hueSum + huePoint(image.GetPixel(X, Y - 1).GetHue())
+        hueSum = hueSum + huePoint(image.GetPixel(X + 1, Y - 1).GetHue())
+        hueSum = hueSum + huePoint(image.GetPixel(X - 1, Y).GetHue())
+        hueSum = hueSum + huePoint(image.GetPixel(X, Y).GetHue())
+        hueSum = hueSum + huePoint(image.GetPixel(X + 1, Y).GetHue())
+        hueSum = hueSum + huePoint(image.GetPixel(X - 1, Y + 1).GetHue())
+        hueSum = hueSum + huePoint(image.GetPixel(X, Y + 1).GetHue())
+        hueSum = hueSum + huePoint(image.GetPixel(X + 1, Y + 1).GetHue())
 
-        Return hueSum / 9.0F
+        Return hueOfSum(hueSum)
+    End Function
+
+    ''' <summary>
+    ''' A hue as a point on the colour wheel. Hues are averaged by adding these points and taking the
+    ''' angle of the sum (hueOfSum), so 355 and 5 average to 0, red, and not to 180, cyan.
+    ''' </summary>
+    Private Function huePoint(ByVal hue As Single) As Numerics.Complex
+        Return Numerics.Complex.FromPolarCoordinates(1, hue * Math.PI / 180)
+    End Function
+
+    Private Function hueOfSum(ByVal sum As Numerics.Complex) As Single
+        Return (sum.Phase * 180 / Math.PI + 360) Mod 360
     End Function
 
     ''' <summary>

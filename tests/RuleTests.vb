@@ -44,6 +44,18 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub AverageHuesGoRoundTheColourWheel()
+        Dim picture As New Bitmap(3, 3)
+        For x As Integer = 0 To 2
+            For y As Integer = 0 To 2
+                picture.SetPixel(x, y, FromHSB(If(x = 1, 355, 5), 1, 0.5))
+            Next
+        Next
+        Dim hues() As Single = {getAverageColor(picture, New displayOverlay With {.boundryWidth = 3, .boundryHeight = 3}).GetHue, regionAverageHue(picture, 1, 1)}
+        Assert.All(hues, Sub(hue) Assert.True(hue < 3 OrElse hue > 357, "red expected, got hue " & hue))
+    End Sub
+
+    <Fact>
     Public Sub ExtractNumbersKeepsDigitsAndCapsThem()
         Assert.Equal({"12", "0", "127", "59"}, {ExtractNumbers("a1b2", 127), ExtractNumbers("", 127), ExtractNumbers("200", 127), ExtractNumbers("123456789012345", 59)})
     End Sub
