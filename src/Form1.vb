@@ -171,7 +171,7 @@ Public Class Form1
         Dim msg As Long
         'Select sounds and play a note.
         ins = instrumentArray(leadCombo.SelectedIndex)
-        msg = ins + &HC0 + 1 'Value for the midiOutShortMsg function.
+        msg = ins * &H100 + &HC0 + 1 'Value for the midiOutShortMsg function.
 
 
         'play a single note when selected

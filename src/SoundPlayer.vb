@@ -1,5 +1,5 @@
 Public Class SoundPlayer
-    Private Declare Function midiOutOpen Lib "winmm.dll" (ByVal lphMidiOut As Long, ByVal uDeviceID As Long, ByVal dwCallback As Long, ByVal dwInstance As Long, ByVal dwFlags As Long) As Long
+    Private Declare Function midiOutOpen Lib "winmm.dll" (ByRef lphMidiOut As Long, ByVal uDeviceID As Long, ByVal dwCallback As Long, ByVal dwInstance As Long, ByVal dwFlags As Long) As Long
     Private Declare Function midiOutClose Lib "winmm.dll" (ByVal hMidiOut As Long) As Long
     Private Declare Function midiOutShortMsg Lib "winmm.dll" (ByVal hMidiOut As Long, ByVal dwMsg As Long) As Long
     Private Declare Sub Sleep Lib "Kernel32" (ByVal dwMilliseconds As Long)
@@ -14,9 +14,10 @@ Public Class SoundPlayer
         ' 1. So voiceNum 1 selects program 0.
         midiOutShortMsg(hMidiOut, RGB(192, voiceNum - 1, 127))
         lanote = 12 + noteNum
-        midiOutShortMsg(hMidiOut, &H7F0090)
+        midiOutShortMsg(hMidiOut, &H7F0090 + lanote * &H100)
         ' Blocks the calling thread for Duration milliseconds.
         Sleep(Duration)
+        midiOutShortMsg(hMidiOut, &H80 + lanote * &H100)
         midiOutClose(hMidiOut)
     End Sub
 End Class
