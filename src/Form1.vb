@@ -373,6 +373,7 @@ Public Class Form1
             e.Graphics.DrawLine(curPen, imageOverlay.cursorMarkerX - 10, imageOverlay.cursorMarkerY, imageOverlay.cursorMarkerX + 10, imageOverlay.cursorMarkerY)
             e.Graphics.DrawLine(curPen, imageOverlay.cursorMarkerX, imageOverlay.cursorMarkerY - 10, imageOverlay.cursorMarkerX, imageOverlay.cursorMarkerY + 10)
             e.Graphics.DrawArc(curPen, imageOverlay.cursorMarkerX - 8, imageOverlay.cursorMarkerY - 8, 16, 16, 0, 359)
+            curPen.Dispose()
 
             'Draw the bounding box
             e.Graphics.DrawRectangle(Pens.Blue, boxOriginX, boxOriginY, Math.Abs(imageOverlay.boundryWidth), Math.Abs(imageOverlay.boundryHeight))

@@ -123,14 +123,16 @@ Public Class displayOverlay
                 .DrawLine(drawPen, _cursorMarkerX - 10, _cursorMarkerY, _cursorMarkerX + 10, _cursorMarkerY)
                 .DrawLine(drawPen, _cursorMarkerX, _cursorMarkerY - 10, _cursorMarkerX, _cursorMarkerY + 10)
                 .DrawArc(drawPen, _cursorMarkerX - 8, _cursorMarkerY - 8, 16, 16, 0, 359)
+                .Dispose()
             End With
+            drawPen.Dispose()
 
         End If
     End Sub
 
     Private Sub validateCursorLocation()
-        If _cursorMarkerX > _image.Width Then _cursorMarkerX = image.Width - 1
-        If _cursorMarkerY > _image.Height Then _cursorMarkerY = _image.Height - 1
+        If _cursorMarkerX >= _image.Width Then _cursorMarkerX = image.Width - 1
+        If _cursorMarkerY >= _image.Height Then _cursorMarkerY = _image.Height - 1
     End Sub
 
     Public Sub displayBoundries(ByVal pBox As PictureBox)
@@ -149,6 +151,7 @@ Public Class displayOverlay
 
             With pBox.CreateGraphics
                 .DrawRectangle(Pens.Blue, CSng(boundryAnchorX), CSng(boundryAnchorY), CSng(Math.Abs(_boundryWidth)), CSng(Math.Abs(_boundryHeight)))
+                .Dispose()
             End With
         End If
 
