@@ -217,9 +217,10 @@ Module supportRoutines
             If GetInputState() <> 0 Then Application.DoEvents()
             For colPointer = imageOverlay.boundryX To imageOverlay.boundryX + imageOverlay.boundryWidth - 1
                 currHue = image.GetPixel(colPointer, rowPointer).GetHue()
-                ' Counts pixels whose hue differs by more than one degree from the previous pixel
-                ' scanned; prevHue carries across row ends and starts at 0.
-                If Math.Abs(currHue - prevHue) > 1 Then
+                ' Counts pixels whose hue differs by more than one degree, the short way round the
+                ' colour wheel, from the previous pixel scanned; prevHue carries across row ends and
+                ' starts at 0.
+                If Math.Abs(currHue - prevHue) > 1 And 360 - Math.Abs(currHue - prevHue) > 1 Then
                     chromaticComplexity = chromaticComplexity + 1
                 End If
                 prevHue = currHue

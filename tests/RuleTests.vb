@@ -44,7 +44,7 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Public Sub AverageHuesGoRoundTheColourWheel()
+    Public Sub HuesGoRoundTheColourWheel()
         Dim picture As New Bitmap(3, 3)
         For x As Integer = 0 To 2
             For y As Integer = 0 To 2
@@ -53,6 +53,11 @@ Public Class RuleTests
         Next
         Dim hues() As Single = {getAverageColor(picture, New displayOverlay With {.boundryWidth = 3, .boundryHeight = 3}).GetHue, regionAverageHue(picture, 1, 1)}
         Assert.All(hues, Sub(hue) Assert.True(hue < 3 OrElse hue > 357, "red expected, got hue " & hue))
+
+        For x As Integer = 0 To 2
+            picture.SetPixel(x, 0, If(x = 1, Color.FromArgb(255, 0, 2), Color.FromArgb(255, 2, 0)))
+        Next
+        Assert.Equal(0, getChromaticComplexity(picture, New displayOverlay With {.boundryWidth = 3, .boundryHeight = 1}))
     End Sub
 
     <Fact>
