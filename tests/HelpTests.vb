@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>Job 15: Help → Contents, Index and Search open the help file in the viewer.</summary>
+''' <summary>Help → Contents, Index and Search open the help file in the viewer.</summary>
 <Collection("main form")>
 Public Class HelpTests
     <Fact>

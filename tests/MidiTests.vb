@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>Jobs 8 and 9, and the rules of the MIDI file the song is written as.</summary>
+''' <summary>Playing and saving the song, and the rules of the MIDI file the song is written as.</summary>
 <Collection("main form")>
 Public Class MidiTests
     Private Function preparedForm() As image2midi.Form1

@@ -1,4 +1,4 @@
-''' <summary>Jobs 2, 3, 5 and 6: the picture, its start point and its region.</summary>
+''' <summary>The picture, its start point and its region.</summary>
 <Collection("main form")>
 Public Class PictureTests
     Private Sub assertLoaded(ByVal fileName As String, ByVal size As Size)

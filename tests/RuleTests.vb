@@ -1,6 +1,6 @@
 Imports image2midi
 
-''' <summary>The rules the jobs rest on: colours, typed numbers, the note rules, bridges and the spiral.</summary>
+''' <summary>The rules the program rests on: colours, typed numbers, the note rules, bridges and the spiral.</summary>
 <Collection("main form")>
 Public Class RuleTests
     Private Function onePixel(ByVal pixel As Color) As Bitmap

@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>Jobs 4, 10, 11, 12, 13 and 14: auto analysis, configurations, the settings, voice and about.</summary>
+''' <summary>Auto analysis, configurations, the settings, voice and about.</summary>
 <Collection("main form")>
 Public Class SettingsTests
     Private Function renderedForm() As image2midi.Form1

@@ -1,4 +1,4 @@
-''' <summary>Jobs 7 and 13: Middle C and the voice settings reach the processor and the song.</summary>
+''' <summary>Middle C and the voice settings reach the processor and the song.</summary>
 <Collection("main form")>
 Public Class VoiceTests
     <Fact>
