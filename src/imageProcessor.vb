@@ -949,15 +949,15 @@ Public Class imageProcessor
         '3. Song exists and overlay was moved
 
         Dim cycles As Integer
-        Dim index As Integer
+        Dim direction As Integer
         Dim movementCount As Integer = 0
-        Dim counterX As Integer
+        Dim legLength As Integer
 
-        ' Legs run up (2), right (1), down (3), left (0). The leg grows after each up and down
-        ' leg, giving step counts 1, 2, 2, 3, 3, 4 and so on.
-        index = 2
+        ' Legs run up, right, down, left. The leg grows after each up and down leg, giving step
+        ' counts 1, 2, 2, 3, 3, 4 and so on.
+        direction = moveUp
 
-        counterX = _resolution
+        legLength = _resolution
 
         If _testCollection.Count = 0 Then
             'Generate a new copy of Note data
@@ -986,36 +986,36 @@ Public Class imageProcessor
                     If supportRoutines.GetInputState() <> 0 Then
                         Application.DoEvents()
                     End If
-                    Select Case index
-                        Case 1
-                            For movementCount = 1 To counterX Step _resolution
+                    Select Case direction
+                        Case moveRight
+                            For movementCount = 1 To legLength Step _resolution
                                 _startX += _resolution
                                 processPixel(sourceImage, _startX, _startY, brightNoteHigh)
                             Next
-                            index = 3
+                            direction = moveDown
 
-                        Case 0
-                            For movementCount = 1 To counterX Step _resolution
+                        Case moveLeft
+                            For movementCount = 1 To legLength Step _resolution
                                 _startX -= _resolution
                                 processPixel(sourceImage, _startX, _startY, brightNoteHigh)
                             Next
-                            index = 2
+                            direction = moveUp
 
-                        Case 2
-                            For movementCount = 1 To counterX Step _resolution
+                        Case moveUp
+                            For movementCount = 1 To legLength Step _resolution
                                 _startY -= _resolution
                                 processPixel(sourceImage, _startX, _startY, brightNoteHigh)
                             Next
-                            index = 1
-                            counterX += _resolution
+                            direction = moveRight
+                            legLength += _resolution
 
-                        Case 3
-                            For movementCount = 1 To counterX Step _resolution
+                        Case moveDown
+                            For movementCount = 1 To legLength Step _resolution
                                 _startY += _resolution
                                 processPixel(sourceImage, _startX, _startY, brightNoteHigh)
                             Next
-                            index = 0
-                            counterX += _resolution
+                            direction = moveLeft
+                            legLength += _resolution
                     End Select
                 Loop
                 ' This call repeats the last note; only its duration comes from the pixel at the
