@@ -368,7 +368,7 @@ Public Class imageProcessor
         Dim totalSingleDuration As Double = 0
         Dim index As Integer = 0
         Dim saveIndex As Integer = 1
-        Dim nextWasChord(2) As Boolean
+        Dim voiceInStep(2) As Boolean
         Dim pad As Integer = 0
         Dim totalChurusDuration As Double = 0
 
@@ -426,7 +426,7 @@ Public Class imageProcessor
                         ' longest duration seen in that step, so the new note starts when that
                         ' note ends. Otherwise this note joins the current step and is harmonized
                         ' against the entry just before it.
-                        If nextWasChord(0) Then
+                        If voiceInStep(treble) Then
                             timeOffset += previousNoteDuration
                             previousNoteDuration = 0
                             rawNoteCollection(index).timeOffset = timeOffset
@@ -447,14 +447,14 @@ Public Class imageProcessor
                         End With
 
                         'Mark that is was a treble note
-                        If nextWasChord(0) = True Then
+                        If voiceInStep(treble) = True Then
                             ' Clearing the other flags after a step advance lets their next notes
                             ' join this new step instead of opening another one.
-                            nextWasChord(1) = False
-                            nextWasChord(2) = False
+                            voiceInStep(bass) = False
+                            voiceInStep(chord) = False
                         End If
 
-                        nextWasChord(0) = True
+                        voiceInStep(treble) = True
 
                         'Save duration
                         If rawNoteCollection(index).duration > previousNoteDuration Then
@@ -462,7 +462,7 @@ Public Class imageProcessor
                         End If
 
                     Else
-                        If nextWasChord(1) Then
+                        If voiceInStep(bass) Then
                             timeOffset += previousNoteDuration
                             previousNoteDuration = 0
                             rawNoteCollection(index).timeOffset = timeOffset
@@ -480,11 +480,11 @@ Public Class imageProcessor
                         End With
 
                         'Mark that is was a bass note
-                        If nextWasChord(1) = True Then
-                            nextWasChord(0) = False
-                            nextWasChord(2) = False
+                        If voiceInStep(bass) = True Then
+                            voiceInStep(treble) = False
+                            voiceInStep(chord) = False
                         End If
-                        nextWasChord(1) = True
+                        voiceInStep(bass) = True
 
                         'Save duration
                         If rawNoteCollection(index).duration > previousNoteDuration Then
@@ -496,7 +496,7 @@ Public Class imageProcessor
                     index += 1
                     ' A 999 marker must be followed by three entries. With fewer, an
                     ' ArgumentOutOfRangeException ends the whole loop in the Catch below.
-                    If nextWasChord(2) Then
+                    If voiceInStep(chord) Then
                         'Adjust OffsetTime for first note only (2/3 chord)
                         timeOffset += previousNoteDuration
                         previousNoteDuration = 0
@@ -550,11 +550,11 @@ Public Class imageProcessor
                         End With
                     End If
                     'Mark that is was a chord
-                    If nextWasChord(2) = True Then
-                        nextWasChord(1) = False
-                        nextWasChord(0) = False
+                    If voiceInStep(chord) = True Then
+                        voiceInStep(bass) = False
+                        voiceInStep(treble) = False
                     End If
-                    nextWasChord(2) = True
+                    voiceInStep(chord) = True
 
                     'Save duration
                     If rawNoteCollection(index).duration > previousNoteDuration Then
@@ -608,24 +608,24 @@ Public Class imageProcessor
     Private Function getTotalDuration(ByVal noteCollection As List(Of rawNote), _
                                       ByVal treble As Boolean) As Double
         Dim singleNote As rawNote
-        Dim trebleDuration(2) As Double
+        Dim voiceDuration(2) As Double
 
         For Each singleNote In noteCollection
             If treble Then
                 'Treble
                 If singleNote.note > 59 Then
-                    trebleDuration(0) += singleNote.duration
+                    voiceDuration(0) += singleNote.duration
                 Else
                     'Bass
-                    trebleDuration(1) += singleNote.duration
+                    voiceDuration(1) += singleNote.duration
                 End If
             End If
         Next
 
-        If trebleDuration(0) > trebleDuration(1) Then
-            Return trebleDuration(0)
+        If voiceDuration(0) > voiceDuration(1) Then
+            Return voiceDuration(0)
         Else
-            Return trebleDuration(1)
+            Return voiceDuration(1)
         End If
 
     End Function
