@@ -293,9 +293,6 @@ Public Class Form1
     End Sub
 
     Private Sub picturebox2_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picturebox2.MouseMove
-        Dim mouseDownHoverX As Integer = 0
-        Dim mouseDownHoverY As Integer = 0
-
         'update the boundry box size if we are dragging the mouse
         If setBounding = True Then
             imageOverlay.boundryWidth = e.X - imageOverlay.boundryX
@@ -484,8 +481,6 @@ Public Class Form1
         End If
 
         'If a picture is loaded. Find the brightness and set resolution based on the brightness
-        Dim tempImage As Image
-        tempImage = PictureBox2.Image
         boundryRegion = imageOverlay.boundryWidth * imageOverlay.boundryHeight
         Select Case boundryRegion
             Case Is < 4000
@@ -509,7 +504,6 @@ Public Class Form1
             Case Else
                 Me.resolutionUpDown.Value = 5
         End Select
-        tempImage = Nothing
         Dim regionBrightness As Single = getAverageBrightness(tempBmp, imageOverlay)
         If regionBrightness > 0.5 Then
             DarkPixelsLongNotesMenuItem.Checked = True

@@ -33,11 +33,8 @@ Public Class chorus
     ''' the rest are left out.
     ''' </summary>
     Public Sub New(ByVal noteCollection As List(Of rawNote), ByVal chorusLength As Double)
-        Dim currentNote As Integer = 1
+        Dim currentNote As Integer = 0
         Dim aggNoteLength As Double = 0.0
-
-        currentNote = 0
-        aggNoteLength = 0.0
 
         While (currentNote < noteCollection.Count) AndAlso ((noteCollection(currentNote).timeOffset + aggNoteLength + noteCollection(currentNote).duration) < chorusLength)
 

@@ -203,12 +203,9 @@ Public Class imageProcessor
         Dim hueNote As Integer = 0
         Dim octave As Integer = 0
         Dim note As Integer = 0
-        Dim newFrequency As Integer = 0
         Dim noteDuration As Double = 0
         Dim noteVolume As Single = 0
-        Dim rawNoteString As String = ""
         Dim vol As Single = 0.0
-        Dim mode As Integer = 0
 
         If initialize Then
             lastNote = 0
@@ -273,9 +270,6 @@ Public Class imageProcessor
                 'If Final note, use the last note setting
                 note = lastNote
             End If
-
-            'Convert note to string for rawnote string. String contains note only.
-            rawNoteString = note.ToString
 
             'Find note's duration
             sourcePixel = tempBmp.GetPixel(xCounter, yCounter)
@@ -365,11 +359,8 @@ Public Class imageProcessor
     Private Sub addRawNotesToSong(ByVal rawNoteCollection As List(Of rawNote), ByVal sustainOn As Boolean)
         Dim previousNoteDuration As Double = 0
         Dim timeOffset As Double = 0
-        Dim totalSingleDuration As Double = 0
         Dim index As Integer = 0
-        Dim saveIndex As Integer = 1
         Dim voiceInStep(2) As Boolean
-        Dim pad As Integer = 0
         Dim totalChurusDuration As Double = 0
 
         'used to separate single and chord notes
@@ -640,7 +631,6 @@ Public Class imageProcessor
         Dim index(chorusCount) As Integer
         Dim chorus(chorusCount) As chorus
         Dim counter As Integer = 1
-        Dim timeOffset As Double = 0
 
         'Determine the location of all choruses
         index(0) = 0
@@ -725,8 +715,6 @@ Public Class imageProcessor
                              ByVal index As Integer)
         'Local variable declaration
         Dim singleNote As rawNote
-        Dim timeOffset As Double = 0
-        Dim diff As Double = 0
 
         For Each singleNote In sourceChorus.notes
             With singleNote
@@ -850,7 +838,6 @@ Public Class imageProcessor
     ''' </summary>
     Private Sub addSingleNotes(ByVal noteCollection As List(Of rawNote), ByVal track1 As midi.track, ByVal sustainOn As Boolean)
         Dim singleNote As rawNote
-        Dim timeOffset As Double = 0
         Dim lastTimeOffset As Double = 0
         Dim counter As Integer = 0
 
@@ -948,7 +935,6 @@ Public Class imageProcessor
         '2. Song generated but overlay was not moved
         '3. Song exists and overlay was moved
 
-        Dim cycles As Integer
         Dim direction As Integer
         Dim movementCount As Integer = 0
         Dim legLength As Integer

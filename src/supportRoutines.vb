@@ -80,13 +80,10 @@ Module supportRoutines
         'Arrays to store Hue, Saturation and Brightness
         '360 => Hue, 0 => Count, 1 => Saturation, 2 => Brightness 
         '(Maximum count can be imageWidth * imageHeight, so use less storage space)
-        Dim maxCount As Single = 0
         ' Visual Basic array bounds are inclusive, so this holds hues 0 to 360 and a hue that
         ' rounds up to 360 still has a slot.
         Dim hsbArray(360, 3) As Single
         Dim maxAt As Integer = 0
-
-        Dim aColor As Color
 
         ' With no image the function returns the default Color value.
         If image Is Nothing Then
