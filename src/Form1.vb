@@ -94,7 +94,7 @@ Public Class Form1
             'Save to a temp file, then play it in the interface
             Song.Save(My.Application.Info.DirectoryPath & "\temp.mid")
         Catch ex As Exception
-            MsgBox("Error while playing: " & ex.Message.ToString)
+            MsgBox("Error while playing: " & ex.Message)
             playMidi.Enabled = True
             Me.Cursor = Cursors.Default
             Exit Sub

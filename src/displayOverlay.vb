@@ -131,7 +131,7 @@ Public Class displayOverlay
     End Sub
 
     Private Sub validateCursorLocation()
-        If _cursorMarkerX >= _image.Width Then _cursorMarkerX = image.Width - 1
+        If _cursorMarkerX >= _image.Width Then _cursorMarkerX = _image.Width - 1
         If _cursorMarkerY >= _image.Height Then _cursorMarkerY = _image.Height - 1
     End Sub
 
@@ -150,7 +150,7 @@ Public Class displayOverlay
             If _boundryHeight < 0 Then boundryAnchorY = _boundryY + _boundryHeight
 
             With pBox.CreateGraphics
-                .DrawRectangle(Pens.Blue, CSng(boundryAnchorX), CSng(boundryAnchorY), CSng(Math.Abs(_boundryWidth)), CSng(Math.Abs(_boundryHeight)))
+                .DrawRectangle(Pens.Blue, boundryAnchorX, boundryAnchorY, Math.Abs(_boundryWidth), Math.Abs(_boundryHeight))
                 .Dispose()
             End With
         End If

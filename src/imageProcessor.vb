@@ -221,14 +221,14 @@ Public Class imageProcessor
                 ' GetHue gives 0 to 360, and 0 for greys. It is scaled to 0 to 12 and rounded, so
                 ' hue 200 gives 6.67, which becomes 7. Hues near 360 round to 12, an octave above
                 ' hue 0.
-                hueNote = (CType(sourcePixel.GetHue / 360 * CSng(12), Integer)) + _noteAdjustment
+                hueNote = (CType(sourcePixel.GetHue / 360 * 12, Integer)) + _noteAdjustment
 
                 'Find the note's Octave
                 sourcePixel = tempBmp.GetPixel(xCounter, yCounter)
                 ' Brightness 0 to 1 becomes octave 0 to 8, so 0.5 gives 4. The clamp applies after
                 ' the adjustment is added. Hue 200 at brightness 0.5 with no adjustments gives 7 +
                 ' 4 × 12 = 55.
-                octave = (CType(sourcePixel.GetBrightness * CSng(8), Integer)) + _octaveAdjustment
+                octave = (CType(sourcePixel.GetBrightness * 8, Integer)) + _octaveAdjustment
                 If octave > 8 Then
                     octave = 8
                 ElseIf octave < 0 Then
@@ -276,7 +276,7 @@ Public Class imageProcessor
             ' Duration also comes from brightness, rounded to 0 to 10. With brightNoteHigh True,
             ' bright pixels get short notes; otherwise the scale is flipped. Brightness 0.5 gives
             ' 5, which maps to 0.5; brightness 1 gives 10, which maps to 0.25.
-            noteDuration = CType(sourcePixel.GetBrightness * CSng(10), Integer)
+            noteDuration = CType(sourcePixel.GetBrightness * 10, Integer)
             If Not brightNoteHigh Then
                 noteDuration = 10 - noteDuration
             End If
@@ -304,7 +304,7 @@ Public Class imageProcessor
             ' note never does.
             If noteDuration >= _maxNoteDuration And _enableChords And Not finalNote Then
                 'Find the note's volume coeffecients for the lead note
-                vol = CSng(Math.Round(sourcePixel.GetSaturation * CSng(3), 0))
+                vol = CSng(Math.Round(sourcePixel.GetSaturation * 3, 0))
                 ' Saturation rounded to 0 to 3, minus 1, gives −1 to 2. Lead volume therefore runs
                 ' from _leadVolume − 5 to _leadVolume + 10. Math.Round rounds halves to even.
                 vol -= 1
@@ -314,7 +314,7 @@ Public Class imageProcessor
                 _rawNoteCollection.Add(New rawNote(0, note, noteVolume, noteDuration))
 
                 'Find the note's volume coeffecients for chords
-                vol = CSng(Math.Round(sourcePixel.GetBrightness * CSng(3), 0))
+                vol = CSng(Math.Round(sourcePixel.GetBrightness * 3, 0))
                 ' Brightness rounded to 0 to 3, minus 2, gives −2 to 1. Chord volume therefore
                 ' runs from _accompanyVolume − 10 to _accompanyVolume + 5.
                 vol -= 2
@@ -338,7 +338,7 @@ Public Class imageProcessor
             Else
 
                 'Find the note's volume coeffecients for single
-                vol = CSng(Math.Round(sourcePixel.GetSaturation * CSng(3), 0))
+                vol = CSng(Math.Round(sourcePixel.GetSaturation * 3, 0))
                 vol -= 1
                 noteVolume = _leadVolume + vol * 5
 

@@ -112,9 +112,9 @@ Module supportRoutines
         Next colPointer
         ' Saturation and brightness are averaged only over pixels in the winning hue bucket, not
         ' over the whole region.
-        hsbArray(maxAt, 1) = CSng(hsbArray(maxAt, 1) / hsbArray(maxAt, 0))
-        hsbArray(maxAt, 2) = CSng(hsbArray(maxAt, 2) / hsbArray(maxAt, 0))
-        Return FromHSB(maxAt, CSng(hsbArray(maxAt, 1)), CSng(hsbArray(maxAt, 2)))
+        hsbArray(maxAt, 1) = hsbArray(maxAt, 1) / hsbArray(maxAt, 0)
+        hsbArray(maxAt, 2) = hsbArray(maxAt, 2) / hsbArray(maxAt, 0)
+        Return FromHSB(maxAt, hsbArray(maxAt, 1), hsbArray(maxAt, 2))
     End Function
 
     ''' <summary>
