@@ -44,7 +44,7 @@ Public Class Form1
             .lowNoteThreshold = scaleLow.Value
             .highNoteThreshold = scaleHigh.Value
             .minNoteDuration = 0
-            .maxNoteDuration = 4
+            .maxNoteDuration = wholeNoteDuration
             .song = Song
             .leadVolume = leadVolume.Value
             .accompanyVolume = 90
@@ -216,15 +216,15 @@ Public Class Form1
         'convert into the note value (e.g. index 1 = 1/8 note, etc...)
         Select Case tempCombo.SelectedIndex
             Case 0
-                noteDuration = 0.25
+                noteDuration = sixteenthNoteDuration
             Case 1
-                noteDuration = 0.5
+                noteDuration = eigthNoteDuration
             Case 2
-                noteDuration = 1
+                noteDuration = quarterNoteDuration
             Case 3
-                noteDuration = 2
+                noteDuration = halfNoteDuration
             Case 4
-                noteDuration = 4
+                noteDuration = wholeNoteDuration
         End Select
 
         If tempCombo.Name = "minNoteCombo" Then

@@ -283,15 +283,15 @@ Public Class imageProcessor
 
             Select Case noteDuration
                 Case Is < 1
-                    noteDuration = 4
+                    noteDuration = wholeNoteDuration
                 Case 1
-                    noteDuration = 2
+                    noteDuration = halfNoteDuration
                 Case 2, 3
-                    noteDuration = 1
+                    noteDuration = quarterNoteDuration
                 Case 4, 5, 6, 7, 8
-                    noteDuration = 0.5
+                    noteDuration = eigthNoteDuration
                 Case Is > 8
-                    noteDuration = 0.25
+                    noteDuration = sixteenthNoteDuration
             End Select
 
             If noteDuration < _minNoteDuration Then
@@ -670,8 +670,8 @@ Public Class imageProcessor
         ' counter was taken before the append, so this bridge joins the last existing note and the
         ' first appended one.
         addBridge(noteCollection, counter - 1, counter)
-        ' The last note is held for 4 to close the song.
-        noteCollection(noteCollection.Count - 1).duration = 4
+        ' The last note is held for a whole note to close the song.
+        noteCollection(noteCollection.Count - 1).duration = wholeNoteDuration
 
         'Garbage Collect
         chorus(0) = Nothing
